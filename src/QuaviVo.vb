@@ -189,6 +189,7 @@ Public Class QuaviVo
 
             strTag = "5"
             'prepare parameter table for retrieval of detail info...
+            ParamTable = New Hashtable
             ParamTable.Add("BDate", Print_TransactionDate)
             ParamTable.Add("BSeries", Print_TransactionSeries)
             ParamTable.Add("BNumber", Print_TerminalNumber)

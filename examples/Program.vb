@@ -24,9 +24,8 @@ Public Module Program
     ''' <summary>Calls the plug-in as the host does, inside a request for a page of the example's folder.</summary>
     Private Function PrintInvoice(ByVal args As String()) As XtraReport
         Dim keys() As String = If(args.Length = 0, SampleBill, args)
-        Dim appFolder As String = AppDomain.CurrentDomain.BaseDirectory
         AppDomain.CurrentDomain.SetData(".appVPath", "/")
-        AppDomain.CurrentDomain.SetData(".appPath", appFolder & "/")
+        AppDomain.CurrentDomain.SetData(".appPath", AppDomain.CurrentDomain.BaseDirectory)
         HttpContext.Current = New HttpContext(New PageRequest("Print/Invoice.aspx"))
 
         Dim print As IISPrint = New QuaviVo()

@@ -21,9 +21,12 @@ Public Class InvoiceTests
         Return output
     End Function
 
+    ' The sample bill, from store 101 to store 102, as the start command prints it with no arguments.
+    Private Shared ReadOnly SampleInvoice As New Lazy(Of String)(Function() Print())
+
     <Fact>
     Public Sub PrintsTheInvoiceOfABillBetweenTwoStores()
-        Dim invoice As String = Print("101", "1", "2026-12-01", "IS")
+        Dim invoice As String = SampleInvoice.Value
 
         For Each line As String In {
             "lblTop: Internal Sales",
@@ -52,14 +55,14 @@ Public Class InvoiceTests
 
     <Fact>
     Public Sub PrintsTheStoresOwnFooterElseTheGenericOne()
-        Assert.Contains("lblfootermsg: Transfers are checked at the receiving store." & vbLf, Print("101", "1", "2026-12-01", "IS"))
+        Assert.Contains("lblfootermsg: Transfers are checked at the receiving store." & vbLf, SampleInvoice.Value)
         Assert.Contains("lblfootermsg: Goods once sold will not be taken back." & vbLf, Print("102", "1", "2026-12-01", "IS"))
     End Sub
 
     <Fact>
     Public Sub PrintsTheTermsFromTheFile()
         Dim terms As String = IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "isprint", "Terms", "Terms.txt"))
-        Assert.Contains("lblterms: " & terms.Replace(vbLf, " | ") & vbLf, Print("101", "1", "2026-12-01", "IS"))
+        Assert.Contains("lblterms: " & terms.Replace(vbLf, " | ") & vbLf, SampleInvoice.Value)
     End Sub
 
     <Fact>

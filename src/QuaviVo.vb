@@ -611,7 +611,7 @@ Public Class QuaviVo
                     rpt.lbleachtaxamt1.Text = Format(drTaxes("TaxAmt"), "FIXED")
                 Else
                     rpt.lbleachtext2.Text = rpt.lbleachtext2.Text + "  @  " & drTaxes("TaxDesc") & ";   " & ":"
-                    rpt.lbleachtaxamt1.Text = rpt.lbleachtaxamt1.Text & drTaxes("TaxAmt")
+                    rpt.lbleachtaxamt1.Text = rpt.lbleachtaxamt1.Text & ";   " & Format(drTaxes("TaxAmt"), "FIXED")
                 End If
             Next
             ' The footer is chosen by the sending store's code, not the receiving store's.

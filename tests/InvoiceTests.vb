@@ -45,7 +45,7 @@ Public Class InvoiceTests
             "lblNetamt1: 1071.00",
             "lbltxtamount: RUPEES : One Thousand Seventy One Only",
             "lbleachtext2: ADD Tax  @  5.00% ;   :  @  12.00%;   :",
-            "lbleachtaxamt1: 35.0036.00",
+            "lbleachtaxamt1: 35.00;   36.00",
             "cellsno=1 cellqty=10 cellproductname=Paracetamol 500 Tab cellbatch=B2301 cellmfgdt=01/26 cellexpiry=12/28 cellvat=25.00 cellrate=50.00 cellamount=500.00 cellpack=10x10",
             "cellsno=2 cellqty=2 cellproductname=Cough Syrup 100ml cellbatch=CS88 cellmfgdt=06/26 cellexpiry=05/28 cellvat=36.00 cellrate=150.00 cellamount=300.00 cellpack=1x1",
             "cellsno=3 cellqty=4 cellproductname=Vitamin C 500 Tab cellbatch=VC12 cellmfgdt=03/26 cellexpiry=02/27 cellvat=10.00 cellrate=50.00 cellamount=200.00 cellpack=1x15"}

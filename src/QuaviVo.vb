@@ -75,20 +75,20 @@ Public Class QuaviVo
         Return strMsg
     End Function
     Public Function CreatePrint() As Object Implements Fennoren.Shopaid.Interfaces.IISPrint.CreatePrint
-        Dim strStoreAddress As String
+        Dim strCustomerAddress1 As String
         Dim strStoreName As String
         Dim strEmail As String
-        Dim strCity As String
+        Dim strCustomerCity As String
         Dim strLandLine As String
         Dim strStorePincode As String
         Dim strMobile As String
-        Dim CST As String
+        Dim strCustomerAddress3 As String
         Dim InvNo As String
         Dim InvDate As Object
         Dim strStoreBrandName As String
         Dim bssNo As String = ""
         Dim PrintDocument As String = ""
-        Dim strStoreCst As String
+        Dim strCustomerAddress2 As String
         Dim strStoreTin As String
         Dim strStoreCstNo As String
         Dim strStoreDlNo As String
@@ -111,7 +111,7 @@ Public Class QuaviVo
         Dim strAddress As New StringBuilder
         Dim strCustomerAdd As New StringBuilder
         Dim strphone As New StringBuilder
-        Dim strStore As New StringBuilder
+        Dim strCustomerPhone As New StringBuilder
         Dim strCst1 As New StringBuilder
         Dim strLstStoreTIN As New StringBuilder
 
@@ -145,17 +145,17 @@ Public Class QuaviVo
 
             Dim rpt As New XtraJan
 
-            Dim str4Footer As String
-            Dim xmlFooter As Xml.XmlDocument
-            str4Footer = BillPrintHelper.GetResult4StoredProcedure("ssp_GetStoreDetails4PrintOut", CStr(Print_StoreCode))
+            Dim strStoreDetails As String
+            Dim xmlStoreDetails As Xml.XmlDocument
+            strStoreDetails = BillPrintHelper.GetResult4StoredProcedure("ssp_GetStoreDetails4PrintOut", CStr(Print_StoreCode))
             ' The helper returns XML on success and some other text otherwise. The presence of the
             ' StoreDetails element is the only success test, and any other text is rethrown with
             ' the procedure name appended.
-            If str4Footer.Contains("<StoreDetails>") Then
-                xmlFooter = New Xml.XmlDocument
-                xmlFooter.LoadXml(str4Footer)
+            If strStoreDetails.Contains("<StoreDetails>") Then
+                xmlStoreDetails = New Xml.XmlDocument
+                xmlStoreDetails.LoadXml(strStoreDetails)
             Else
-                Throw New ApplicationException(str4Footer & "-ssp_GetStoreDetails4PrintOut")
+                Throw New ApplicationException(strStoreDetails & "-ssp_GetStoreDetails4PrintOut")
             End If
 
             Dim nStoreCode As Integer = CInt(CStr(StoreCode))
@@ -163,11 +163,11 @@ Public Class QuaviVo
             strTag = "18"
             ' This node describes the sending store (Print_StoreCode). It supplies the header, the
             ' "For" signature line and the sender's tax numbers.
-            objstoreBrandNode = xmlFooter.SelectSingleNode("//StoreDetails/Store")
+            objstoreBrandNode = xmlStoreDetails.SelectSingleNode("//StoreDetails/Store")
 
             strTag = "3"
             Dim objXmlNodeStoreDetail As Xml.XmlNode
-            objXmlNodeStoreDetail = xmlFooter.SelectSingleNode("//StoreDetails/Store")
+            objXmlNodeStoreDetail = xmlStoreDetails.SelectSingleNode("//StoreDetails/Store")
             ' Amount precision comes from the store's Precision attribute, and quantity precision
             ' comes from the Precision4Quantity app setting. Both are passed into the detail
             ' query, so the item values arrive already formatted.
@@ -247,12 +247,12 @@ Public Class QuaviVo
                 Throw New ApplicationException(sbstoresBrandDetail & "-ssp_GetStoreDetails4PrintOut")
             End If
 
-            Dim L1 As String
-            Dim C1 As String
-            Dim N1 As String
-            Dim I1 As String
-            Dim CC1 As String
-            L1 = "Internal Sales"
+            Dim strTitle As String
+            Dim strStoreAddress1 As String
+            Dim strStoreAddress3 As String
+            Dim strStoreCity As String
+            Dim strStoreAddress2 As String
+            strTitle = "Internal Sales"
             If Not objstoreBrandNode.Attributes("StoreBrandName").Value Is Nothing And objstoreBrandNode.Attributes("StoreBrandName").Value <> "" Then
 
                 strStoreBrandName = objstoreBrandNode.Attributes("StoreBrandName").Value
@@ -264,19 +264,19 @@ Public Class QuaviVo
             End If
             If Not objstoreBrandNode.Attributes("Address1").Value Is Nothing And objstoreBrandNode.Attributes("Address1").Value <> "" Then
 
-                C1 = objstoreBrandNode.Attributes("Address1").Value
+                strStoreAddress1 = objstoreBrandNode.Attributes("Address1").Value
             End If
             If Not objstoreBrandNode.Attributes("Address2").Value Is Nothing And objstoreBrandNode.Attributes("Address2").Value <> "" Then
 
-                CC1 = objstoreBrandNode.Attributes("Address2").Value
+                strStoreAddress2 = objstoreBrandNode.Attributes("Address2").Value
             End If
             If Not objstoreBrandNode.Attributes("Address3").Value Is Nothing And objstoreBrandNode.Attributes("Address3").Value <> "" Then
 
-                N1 = objstoreBrandNode.Attributes("Address3").Value
+                strStoreAddress3 = objstoreBrandNode.Attributes("Address3").Value
             End If
             If Not objstoreBrandNode.Attributes("CityName").Value Is Nothing And objstoreBrandNode.Attributes("CityName").Value <> "" Then
 
-                I1 = objstoreBrandNode.Attributes("CityName").Value
+                strStoreCity = objstoreBrandNode.Attributes("CityName").Value
             End If
             If Not objstoreBrandNode.Attributes("Pincode").Value Is Nothing And objstoreBrandNode.Attributes("Pincode").Value <> "" Then
 
@@ -319,8 +319,8 @@ Public Class QuaviVo
             End If
 
 
-            If Not L1 Is Nothing And L1 <> "" Then
-                rpt.lblTop.Text = L1
+            If Not strTitle Is Nothing And strTitle <> "" Then
+                rpt.lblTop.Text = strTitle
             End If
 
 
@@ -340,20 +340,20 @@ Public Class QuaviVo
             ' Blank parts are skipped. For example, Address1 "A", empty Address2, Address3 "C",
             ' City "D" and Pincode "P" print as "A", a line break, then "C,D-P". The pincode
             ' prints only when a city is present.
-            If Not C1 Is Nothing And C1 <> "" Then
-                strAddress.Append(C1 & vbCrLf)
+            If Not strStoreAddress1 Is Nothing And strStoreAddress1 <> "" Then
+                strAddress.Append(strStoreAddress1 & vbCrLf)
             End If
-            If Not CC1 Is Nothing And CC1 <> "" Then
-                strAddress.Append(CC1 & vbCrLf)
+            If Not strStoreAddress2 Is Nothing And strStoreAddress2 <> "" Then
+                strAddress.Append(strStoreAddress2 & vbCrLf)
             End If
-            If Not N1 Is Nothing And N1 <> "" Then
-                strAddress.Append(N1 & ",")
+            If Not strStoreAddress3 Is Nothing And strStoreAddress3 <> "" Then
+                strAddress.Append(strStoreAddress3 & ",")
             End If
-            If Not I1 Is Nothing And I1 <> "" Then
+            If Not strStoreCity Is Nothing And strStoreCity <> "" Then
                 If Not strStorePincode Is Nothing And strStorePincode <> "" Then
-                    strAddress.Append(I1 & "-" & strStorePincode)
+                    strAddress.Append(strStoreCity & "-" & strStorePincode)
                 Else
-                    strAddress.Append(I1)
+                    strAddress.Append(strStoreCity)
                 End If
             End If
             rpt.lblAddress.Text = strAddress.ToString
@@ -411,19 +411,19 @@ Public Class QuaviVo
             End If
             If Not objstoreBrandNode.Attributes("Address1").Value Is Nothing And objstoreBrandNode.Attributes("Address1").Value <> "" Then
 
-                strStoreAddress = objstoreBrandNode.Attributes("Address1").Value
+                strCustomerAddress1 = objstoreBrandNode.Attributes("Address1").Value
             End If
             If Not objstoreBrandNode.Attributes("Address2").Value Is Nothing And objstoreBrandNode.Attributes("Address2").Value <> "" Then
 
-                strStoreCst = objstoreBrandNode.Attributes("Address2").Value
+                strCustomerAddress2 = objstoreBrandNode.Attributes("Address2").Value
             End If
             If Not objstoreBrandNode.Attributes("Address3").Value Is Nothing And objstoreBrandNode.Attributes("Address3").Value <> "" Then
 
-                CST = objstoreBrandNode.Attributes("Address3").Value
+                strCustomerAddress3 = objstoreBrandNode.Attributes("Address3").Value
             End If
             If Not objstoreBrandNode.Attributes("CityName").Value Is Nothing And objstoreBrandNode.Attributes("CityName").Value <> "" Then
 
-                strCity = objstoreBrandNode.Attributes("CityName").Value
+                strCustomerCity = objstoreBrandNode.Attributes("CityName").Value
             End If
             If Not objstoreBrandNode.Attributes("Pincode").Value Is Nothing And objstoreBrandNode.Attributes("Pincode").Value <> "" Then
 
@@ -466,20 +466,20 @@ Public Class QuaviVo
                 End If
             End If
 
-            If Not strStoreAddress Is Nothing And strStoreAddress <> "" Then
-                strCustomerAdd.Append(strStoreAddress & vbCrLf)
+            If Not strCustomerAddress1 Is Nothing And strCustomerAddress1 <> "" Then
+                strCustomerAdd.Append(strCustomerAddress1 & vbCrLf)
             End If
-            If Not strStoreCst Is Nothing And strStoreCst <> "" Then
-                strCustomerAdd.Append(strStoreCst & vbCrLf)
+            If Not strCustomerAddress2 Is Nothing And strCustomerAddress2 <> "" Then
+                strCustomerAdd.Append(strCustomerAddress2 & vbCrLf)
             End If
-            If Not CST Is Nothing And CST <> "" Then
-                strCustomerAdd.Append(CST & ",")
+            If Not strCustomerAddress3 Is Nothing And strCustomerAddress3 <> "" Then
+                strCustomerAdd.Append(strCustomerAddress3 & ",")
             End If
-            If Not strCity Is Nothing And strCity <> "" Then
+            If Not strCustomerCity Is Nothing And strCustomerCity <> "" Then
                 If Not strStorePIncode1 Is Nothing And strStorePIncode1 <> "" Then
-                    strCustomerAdd.Append(strCity & "-" & strStorePIncode1)
+                    strCustomerAdd.Append(strCustomerCity & "-" & strStorePIncode1)
                 Else
-                    strCustomerAdd.Append(strCity)
+                    strCustomerAdd.Append(strCustomerCity)
                 End If
             End If
             rpt.lblCustomerAddress.Text = strCustomerAdd.ToString
@@ -487,14 +487,14 @@ Public Class QuaviVo
             ' Unlike the sender block, the receiving store's landline and mobile print on separate
             ' Tel and Mobile lines.
             If Not strLandline1 Is Nothing And strLandline1 <> "" And Not strMobile1 Is Nothing And strMobile1 <> "" Then
-                strStore.Append("Tel       : " & strLandline1 & vbCrLf)
-                strStore.Append("Mobile   : " & strMobile1)
+                strCustomerPhone.Append("Tel       : " & strLandline1 & vbCrLf)
+                strCustomerPhone.Append("Mobile   : " & strMobile1)
             ElseIf Not strLandline1 Is Nothing And strLandline1 <> "" Then
-                strStore.Append("Tel       : " & strLandline1 & vbCrLf)
+                strCustomerPhone.Append("Tel       : " & strLandline1 & vbCrLf)
             ElseIf Not strMobile1 Is Nothing And strMobile1 <> "" Then
-                strStore.Append("Mobile   : " & strMobile1)
+                strCustomerPhone.Append("Mobile   : " & strMobile1)
             End If
-            rpt.lblCustomerPhone.Text = strStore.ToString
+            rpt.lblCustomerPhone.Text = strCustomerPhone.ToString
 
 
             'invoice details

@@ -158,7 +158,7 @@ Public Class QuaviVo
                 Throw New ApplicationException(strStoreDetails & "-ssp_GetStoreDetails4PrintOut")
             End If
 
-            Dim nStoreCode As Integer = CInt(CStr(StoreCode))
+            Dim nStoreCode As Integer = StoreCode
 
             strTag = "18"
             ' This node describes the sending store (Print_StoreCode). It supplies the header, the

@@ -584,11 +584,11 @@ Public Class QuaviVo
             For Each drinvoice As DataRow In dstArticles.Tables(0).Rows
                 drfind = tbTaxTable.Rows.Find(drinvoice("Tax"))
                 If Not (drfind Is Nothing) Then
-                    drfind.Item(1) = Val(drfind.Item(1)) + Val(drinvoice("TaxAmount"))
+                    drfind("TaxAmt") = Val(drfind("TaxAmt")) + Val(drinvoice("TaxAmount"))
                 Else
                     drTaxes = tbTaxTable.NewRow
-                    drTaxes.Item(0) = drinvoice("Tax")
-                    drTaxes.Item(1) = drinvoice("TaxAmount")
+                    drTaxes("TaxDesc") = drinvoice("Tax")
+                    drTaxes("TaxAmt") = drinvoice("TaxAmount")
                     tbTaxTable.Rows.Add(drTaxes)
                 End If
                 tbTaxTable.AcceptChanges()
